@@ -548,7 +548,10 @@ Public Class GLAcctStat
         If DataGridView1.Rows.Count <= 0 Then
             MsgBox("No Data Exist to Export!") : Exit Sub
         Else
-
+            ' Excel opens the statement's HTML table as a sheet.
+            Using dlg As New SaveFileDialog With {.Filter = "Excel files (*.xls)|*.xls", .FileName = acctcdfm.Text & ".xls"}
+                If dlg.ShowDialog() = DialogResult.OK Then System.IO.File.WriteAllText(dlg.FileName, ConvertToHtmlFile())
+            End Using
 
         End If
     End Sub
