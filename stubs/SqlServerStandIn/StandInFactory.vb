@@ -26,14 +26,6 @@ Public NotInheritable Class StandInFactory
     Public Overrides Function CreateDataAdapter() As DbDataAdapter
         Return New StandInDataAdapter()
     End Function
-
-    Private Shared Function NullsAsSqlServer(ByVal orderBy As Match) As String
-        Dim terms() As String = orderBy.Groups(1).Value.Split(","c)
-        For i As Integer = 0 To terms.Length - 1
-            terms(i) = terms(i).Trim() & If(terms(i).Trim().ToLower().EndsWith(" desc"), " nulls last", " nulls first")
-        Next
-        Return "order by " & String.Join(",", terms)
-    End Function
 End Class
 
 Public Class StandInDataAdapter
