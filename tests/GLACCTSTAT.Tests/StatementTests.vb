@@ -183,6 +183,7 @@ Public Class StatementTests
     <Fact>
     Public Sub Print_ShowsTheStatementInTheReportWindow()
         Dim s As GLStatement = ShowAccount("1001")
+        Assert.True(s.cmdPrnt.Visible)
         Assert.Equal({"Report"}, Messages(Sub() s.cmdPrnt.PerformClick()))
         Dim html As String = CStr(CallHidden(s, "ConvertToHtmlFile"))
         Assert.Contains("Account : 1001 - Cash", html)
