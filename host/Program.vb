@@ -18,6 +18,7 @@ Module Program
         mdatefm = CDate(cfg("mdatefm"))
         mdateto = CDate(cfg("mdateto"))
         sStartupPath = Application.StartupPath
+        IO.Directory.CreateDirectory(IO.Path.Combine(sStartupPath, "parameters"))
         sComponentPath = IO.Path.GetDirectoryName(GetType(GLACCTSTAT.GLAcctStat).Assembly.Location)
         dtbranches = getdata(dsnCompType, dsnCompStr, "select brancode,brandesc from branches order by brancode")
         snoofbranches = dtbranches.Rows.Count
