@@ -15,6 +15,7 @@ Public Class GLAcctStat
     Dim AlowAdd As Boolean, AlowEdt As Boolean, AlowDel As Boolean, AlowPrnt As Boolean
     Dim dtTable As DataTable
     Dim macctcode As String, AlowExport As Boolean, AlowEmail As Boolean
+    Dim mshowndatefm As Date, mshowndateto As Date
     ''' <summary>
     ''' Enter acts as Tab in text boxes, combo boxes and date pickers. Returning True consumes the
     ''' key. The test compares the exact type name, so a control of a derived type with another name
@@ -151,14 +152,14 @@ Public Class GLAcctStat
 
         ' A limit of 0 means no limit. Only the from-date is checked, counting days to today
         ' inclusive. Example: limit 90 and a from-date 100 days ago gives 101, which is over. The
-        ' range is reset to today minus 90 through 30 days after that, and the report is not
-        ' shown.
+        ' range is reset to today minus 89, the earliest date the limit allows, through 30 days
+        ' after that, and the report is not shown.
         If sReportLimitDays <> 0 Then
             Dim sProceedReport As Integer = 0
             sProceedReport = DateDiff(DateInterval.Day, mdatefm, Now())
             sProceedReport = sProceedReport + 1
             If sProceedReport > sReportLimitDays Then
-                mdatefm = Now.AddDays(sReportLimitDays * -1)
+                mdatefm = Now.AddDays((sReportLimitDays - 1) * -1)
                 mdateto = mdatefm.AddDays(30)
                 MsgBox("Please dont use date beyond { " & Format(mdatefm, sDtFormatMMM) & " } ")
                 datefm.Value = mdatefm : dateto.Value = mdateto
@@ -315,6 +316,7 @@ Public Class GLAcctStat
 
         dtTable = New DataTable("RptTable")
         dtTable = getdataseq(dsnCompType, dsnCompStr, mQuery)
+        mshowndatefm = mdatefm : mshowndateto = mdateto
         ttrdr.Text = 0 : ttrcr.Text = 0 : TrRdrTot = 0
         ' Running balance is debit minus credit, accumulated in row order. Example: opening 1,000
         ' debit, then debit 200, then credit 50 gives balances 1,000, 1,200 and 1,150. Debit total
@@ -582,7 +584,7 @@ Public Class GLAcctStat
         BranchList.ClearSelected()
         For i = 0 To BranchList.Items.Count - 1
             BranchList.SelectedItem = i
-            If Val(Microsoft.VisualBasic.Left(UCase(BranchList.Items(i).ToString), 1)) = sBranCode Then
+            If Val(Split(UCase(BranchList.Items(i).ToString), "-")(0)) = sBranCode Then
                 BranchList.SetItemCheckState(i, CheckState.Checked)
             Else
                 BranchList.SetItemCheckState(i, CheckState.Unchecked)
@@ -604,7 +606,7 @@ Public Class GLAcctStat
         BranchList.ClearSelected()
         For i = 0 To BranchList.Items.Count - 1
             BranchList.SelectedItem = i
-            If Val(Microsoft.VisualBasic.Left(UCase(BranchList.Items(i).ToString), 1)) = sBranCode Then
+            If Val(Split(UCase(BranchList.Items(i).ToString), "-")(0)) = sBranCode Then
                 BranchList.SetItemCheckState(i, CheckState.Checked)
             Else
                 BranchList.SetItemCheckState(i, CheckState.Unchecked)
@@ -633,9 +635,9 @@ Public Class GLAcctStat
         sb.Append("<br />")
         sb.Append("<center><h1>" & System.Net.WebUtility.HtmlEncode(Convert.ToString(scompnameprint)) & "</center></h1>")
         sb.Append("<center><h3>Accounts Statement</center></h3>")
-        ' The period comes from the pickers. If they were changed without pressing Show, it can
-        ' differ from the range last queried.
-        sb.Append("<center><h3>For the Period : " & Format(datefm.Value, sDTDefaultFMT) & " - " & Format(dateto.Value, sDTDefaultFMT) & "</center></h3>")
+        ' The period is the range the grid's rows were queried for, even if the pickers have been
+        ' changed or reset since.
+        sb.Append("<center><h3>For the Period : " & Format(mshowndatefm, sDTDefaultFMT) & " - " & Format(mshowndateto, sDTDefaultFMT) & "</center></h3>")
         sb.Append("<br />")
         sb.Append("<center><h3>Account : " & System.Net.WebUtility.HtmlEncode(acctcdfm.Text) & " - " & System.Net.WebUtility.HtmlEncode(acctcdfm_desc.Text) & "</center></h3>")
 

@@ -89,11 +89,13 @@ Public Class StatementTests
         s.acctcdfm.Text = "1001"
         s.datefm.Value = Today.AddDays(-100)
         Dim said As List(Of String) = Messages(Sub() s.cmdShowReport.PerformClick())
-        Assert.Equal({"Please dont use date beyond { " & Format(Today.AddDays(-90), sDtFormatMMM) & " } "}, said)
-        Assert.Equal(Today.AddDays(-90), s.datefm.Value.Date)
-        Assert.Equal(Today.AddDays(-60), s.dateto.Value.Date)
+        Assert.Equal({"Please dont use date beyond { " & Format(Today.AddDays(-89), sDtFormatMMM) & " } "}, said)
+        Assert.Equal(Today.AddDays(-89), s.datefm.Value.Date)
+        Assert.Equal(Today.AddDays(-59), s.dateto.Value.Date)
         Assert.Equal(0, s.DataGridView1.Rows.Count)
         Assert.Equal(Format(Today.AddDays(-100), sDtQuery), File.ReadAllText(sStartupPath & "\parameters\datefm.txt"))
+        Assert.Empty(Messages(Sub() s.cmdShowReport.PerformClick()))
+        Assert.NotEqual(0, s.DataGridView1.Rows.Count)
     End Sub
 
     <Fact>
@@ -159,9 +161,10 @@ Public Class StatementTests
 
     <Fact>
     Public Sub BranchButtons_CheckAllOrTheLoginBranchOnly()
+        dtbranches.Rows.Add(12, "WEST")
         Dim s As GLStatement = OpenScreen()
         s.BranAll.PerformClick()
-        Assert.Equal(2, s.BranchList.CheckedItems.Count)
+        Assert.Equal(3, s.BranchList.CheckedItems.Count)
         s.BranDefault.PerformClick()
         Assert.Equal({"1 - MAIN"}, s.BranchList.CheckedItems.Cast(Of Object).Select(Function(i) i.ToString()))
     End Sub
