@@ -50,7 +50,7 @@ Public Class GLAcctStat
     Private Function SqlText(ByVal value As String) As String
         Return Replace(value, "'", "''")
     End Function
-    Private Sub GLGenldgr_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub GLAcctStat_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim FilePath As String = "", AsmModule As String, musrAsm As System.Reflection.AssemblyName
         musrAsm = Me.GetType.Assembly.GetName
         AsmModule = musrAsm.Name : AsmModule = AsmModule + ".dll"
@@ -542,11 +542,11 @@ Public Class GLAcctStat
         Me.Close()
     End Sub
 
-    Private Sub GenLedgr_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+    Private Sub GLAcctStat_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub CompanyProfileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CompanyProfileToolStripMenuItem.Click
+    Private Sub ExportToExcelToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExportToExcelToolStripMenuItem.Click
         If DataGridView1.Rows.Count <= 0 Then
             MsgBox("No Data Exist to Export!") : Exit Sub
         Else

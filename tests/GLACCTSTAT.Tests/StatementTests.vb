@@ -201,14 +201,14 @@ Public Class StatementTests
     Public Sub PrintAndExport_WithNoRows_SaySo()
         Dim s As GLStatement = OpenScreen()
         Assert.Equal({"Data not exist for selected criteria"}, Messages(Sub() s.cmdPrnt.PerformClick()))
-        Assert.Equal({"No Data Exist to Export!"}, Messages(Sub() s.CompanyProfileToolStripMenuItem.PerformClick()))
+        Assert.Equal({"No Data Exist to Export!"}, Messages(Sub() s.ExportToExcelToolStripMenuItem.PerformClick()))
     End Sub
 
     <Fact>
     Public Sub Export_WritesTheStatementToTheChosenXlsFile()
         Dim s As GLStatement = ShowAccount("1001")
         Dim file As String = Path.Combine(sStartupPath, "statement.xls")
-        Answering(Sub() s.CompanyProfileToolStripMenuItem.PerformClick(), Sub(f) SaveAs(f, file))
+        Answering(Sub() s.ExportToExcelToolStripMenuItem.PerformClick(), Sub(f) SaveAs(f, file))
         Dim written As String = IO.File.ReadAllText(file)
         Assert.Contains("Cash sale", written)
         Assert.Contains(">650.00<", written)
