@@ -51,14 +51,14 @@ Public Class GLAcctStat
         Return Replace(value, "'", "''")
     End Function
     Private Sub GLAcctStat_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim FilePath As String = "", AsmModule As String, musrAsm As System.Reflection.AssemblyName
+        Dim AsmVersion As String = "", AsmModule As String, musrAsm As System.Reflection.AssemblyName
         musrAsm = Me.GetType.Assembly.GetName
         AsmModule = musrAsm.Name : AsmModule = AsmModule + ".dll"
         If IO.File.Exists(sComponentPath & "\" & AsmModule) Then
             Dim info As Object = FileVersionInfo.GetVersionInfo(sComponentPath & "\" & AsmModule)
-            FilePath = info.FileVersion.ToString
+            AsmVersion = info.FileVersion.ToString
         End If
-        Me.Text = sMenudesc & " @ " & sCompName & " (" & sUserId & ") Ver. " & FilePath
+        Me.Text = sMenudesc & " @ " & sCompName & " (" & sUserId & ") Ver. " & AsmVersion
         ' sAccess is a string of positional flags, one character each: 1 add, 2 edit, 3 delete, 4
         ' print, 6 export, 7 email. Position 5 is not read here. If sAccess is shorter than a
         ' position, Mid returns an empty string, so that right is off.
@@ -155,10 +155,10 @@ Public Class GLAcctStat
         ' range is reset to today minus 89, the earliest date the limit allows, through 30 days
         ' after that, and the report is not shown.
         If sReportLimitDays <> 0 Then
-            Dim sProceedReport As Integer = 0
-            sProceedReport = DateDiff(DateInterval.Day, mdatefm, Now())
-            sProceedReport = sProceedReport + 1
-            If sProceedReport > sReportLimitDays Then
+            Dim ReportDays As Integer = 0
+            ReportDays = DateDiff(DateInterval.Day, mdatefm, Now())
+            ReportDays = ReportDays + 1
+            If ReportDays > sReportLimitDays Then
                 mdatefm = Now.AddDays((sReportLimitDays - 1) * -1)
                 mdateto = mdatefm.AddDays(30)
                 MsgBox("Please dont use date beyond { " & Format(mdatefm, sDtFormatMMM) & " } ")
@@ -176,13 +176,13 @@ Public Class GLAcctStat
             If Len(Trim(sbranlist)) <> 0 Then sbranlist = sbranlist & ","
             Dim strList As String
             Dim Values() As String
-            Dim strQuote As String
+            Dim strCode As String
             Dim strValue As String
             strList = UCase(itmChecked.ToString)
             strValue = strList
             Values = strValue.Split(New String() {"-"}, StringSplitOptions.RemoveEmptyEntries)
-            For Each strQuote In Values
-                sbranlist = sbranlist & strQuote
+            For Each strCode In Values
+                sbranlist = sbranlist & strCode
                 Exit For
             Next
         Next
@@ -221,7 +221,7 @@ Public Class GLAcctStat
     ''' zero debit and credit, so they do not move the balance.
     ''' </summary>
     Private Sub ShowLedger()
-        Dim TrRdrTot As Decimal
+        Dim RunningBalance As Decimal
         Me.Cursor = Cursors.AppStarting
         mQuery = "select dt3.acctcode,x.acctdesc,dt3.vochdate,dt3.seqno,"
         mQuery = mQuery + "dt3.brancode,dt3.vochtype,dt3.vochno,dt3.refno,dt3.refdate,dt3.remarks,"
@@ -317,7 +317,7 @@ Public Class GLAcctStat
         dtTable = New DataTable("RptTable")
         dtTable = getdataseq(dsnCompType, dsnCompStr, mQuery)
         mshowndatefm = mdatefm : mshowndateto = mdateto
-        ttrdr.Text = 0 : ttrcr.Text = 0 : TrRdrTot = 0
+        ttrdr.Text = 0 : ttrcr.Text = 0 : RunningBalance = 0
         ' Running balance is debit minus credit, accumulated in row order. Example: opening 1,000
         ' debit, then debit 200, then credit 50 gives balances 1,000, 1,200 and 1,150. Debit total
         ' is 1,200 and credit total is 50.
@@ -326,9 +326,9 @@ Public Class GLAcctStat
             ' Val("1,200.00") would read as 1.
             ttrdr.Text = Val(ttrdr.Text) + Val(row.Item("debit").ToString)
             ttrcr.Text = Val(ttrcr.Text) + Val(row.Item("credit").ToString)
-            TrRdrTot = TrRdrTot + Val(row.Item("debit").ToString)
-            TrRdrTot = TrRdrTot - Val(row.Item("credit").ToString)
-            row.Item("closamnt") = TrRdrTot
+            RunningBalance = RunningBalance + Val(row.Item("debit").ToString)
+            RunningBalance = RunningBalance - Val(row.Item("credit").ToString)
+            row.Item("closamnt") = RunningBalance
         Next row
         ' Marks the written balances as unchanged so the table carries no pending edits.
         dtTable.AcceptChanges()
