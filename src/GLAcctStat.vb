@@ -10,7 +10,7 @@ Imports System.Net.Mail
 ''' dates and branches, keeps a running balance, and prints the grid as HTML.
 ''' </summary>
 Public Class GLAcctStat
-    Private misErrors As VariantType
+    Private misErrors As Integer
     Dim mQuery As String, TmpQuery As String, mErrMessage As String
     Dim AlowAdd As Boolean, AlowEdt As Boolean, AlowDel As Boolean, AlowPrnt As Boolean
     Dim dtTable As DataTable
@@ -26,7 +26,7 @@ Public Class GLAcctStat
         kpd = msg.WParam.ToInt32
         Select Case kpd
             Case Keys.Enter
-                Select Case Me.ActiveControl.GetType.Name.Trim.ToString.ToUpper
+                Select Case Me.ActiveControl.GetType.Name.ToUpper
                     Case "TextBox".ToUpper
                         SendKeys.Send("{tab}")
                         Return True
@@ -51,11 +51,10 @@ Public Class GLAcctStat
         Return Replace(value, "'", "''")
     End Function
     Private Sub GLAcctStat_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim AsmVersion As String = "", AsmModule As String, musrAsm As System.Reflection.AssemblyName
-        musrAsm = Me.GetType.Assembly.GetName
-        AsmModule = musrAsm.Name : AsmModule = AsmModule + ".dll"
+        Dim AsmVersion As String = "", AsmModule As String
+        AsmModule = Me.GetType.Assembly.GetName.Name + ".dll"
         If IO.File.Exists(sComponentPath & "\" & AsmModule) Then
-            Dim info As Object = FileVersionInfo.GetVersionInfo(sComponentPath & "\" & AsmModule)
+            Dim info As FileVersionInfo = FileVersionInfo.GetVersionInfo(sComponentPath & "\" & AsmModule)
             AsmVersion = info.FileVersion.ToString
         End If
         Me.Text = sMenudesc & " @ " & sCompName & " (" & sUserId & ") Ver. " & AsmVersion
@@ -99,9 +98,9 @@ Public Class GLAcctStat
 
         ' With a single branch the list is hidden but still filled, and the login branch stays
         ' checked. The branch filter therefore still gets one code.
-        BranchList.Visible = If(snoofbranches > 1, True, False)
-        BranAll.Visible = If(snoofbranches > 1, True, False)
-        BranDefault.Visible = If(snoofbranches > 1, True, False)
+        BranchList.Visible = snoofbranches > 1
+        BranAll.Visible = snoofbranches > 1
+        BranDefault.Visible = snoofbranches > 1
 
         ' A linked account code opens the statement straight away. That ShowLedger call uses
         ' sbranlist as it currently stands, because sbranlist is rebuilt from the check boxes only
@@ -155,9 +154,7 @@ Public Class GLAcctStat
         ' range is reset to today minus 89, the earliest date the limit allows, through 30 days
         ' after that, and the report is not shown.
         If sReportLimitDays <> 0 Then
-            Dim ReportDays As Integer = 0
-            ReportDays = DateDiff(DateInterval.Day, mdatefm, Now())
-            ReportDays = ReportDays + 1
+            Dim ReportDays As Integer = DateDiff(DateInterval.Day, mdatefm, Now()) + 1
             If ReportDays > sReportLimitDays Then
                 mdatefm = Now.AddDays((sReportLimitDays - 1) * -1)
                 mdateto = mdatefm.AddDays(30)
@@ -177,10 +174,8 @@ Public Class GLAcctStat
             Dim strList As String
             Dim Values() As String
             Dim strCode As String
-            Dim strValue As String
             strList = UCase(itmChecked.ToString)
-            strValue = strList
-            Values = strValue.Split(New String() {"-"}, StringSplitOptions.RemoveEmptyEntries)
+            Values = strList.Split(New String() {"-"}, StringSplitOptions.RemoveEmptyEntries)
             For Each strCode In Values
                 sbranlist = sbranlist & strCode
                 Exit For
@@ -314,7 +309,6 @@ Public Class GLAcctStat
         ' below. Changing it changes every Balance value.
         mQuery = mQuery + "order by dt3.acctcode,x.acctdesc,dt3.seqno,dt3.vochdate,dt3.vochtype,dt3.vochno,dt3.remarks "
 
-        dtTable = New DataTable("RptTable")
         dtTable = getdataseq(dsnCompType, dsnCompStr, mQuery)
         mshowndatefm = mdatefm : mshowndateto = mdateto
         ttrdr.Text = 0 : ttrcr.Text = 0 : RunningBalance = 0
@@ -401,9 +395,6 @@ Public Class GLAcctStat
         ttrdr.Text = Format(Val(ttrdr.Text), "#,#00.00")
         ttrcr.Text = Format(Val(ttrcr.Text), "#,#00.00")
         tclosamnt.Text = Format(Val(tclosamnt.Text), "#,#00.00")
-
-        Dim I As Integer
-        I = DataGridView1.ColumnCount - 1
 
         If DataGridView1.RowCount > 0 Then
             cmdPrnt.Enabled = True
@@ -526,8 +517,7 @@ Public Class GLAcctStat
         If destout = 1 Or destout = 2 Then
             '=======CONVERT TO HTML
             Me.Cursor = Cursors.Default
-            Dim htmlpage As String = ""
-            htmlpage = ConvertToHtmlFile()
+            Dim htmlpage As String = ConvertToHtmlFile()
             Me.Cursor = Cursors.Default
             Dim frmw As New ShowHTMLRpt
             With frmw
@@ -619,7 +609,6 @@ Public Class GLAcctStat
     ''' order, and takes values from the cells, so grid sorting carries over.
     ''' </summary>
     Private Function ConvertToHtmlFile() As String
-        Dim strifexsist As String = ""
         Dim sb As New StringBuilder()
         sb.Append("<html xmlns='http://www.w3.org/1999/xhtml'>")
         sb.Append("<head>")
@@ -633,19 +622,13 @@ Public Class GLAcctStat
         sb.Append("</head>")
         sb.Append("<body>")
         sb.Append("<br />")
-        sb.Append("<center><h1>" & System.Net.WebUtility.HtmlEncode(Convert.ToString(scompnameprint)) & "</center></h1>")
+        sb.Append("<center><h1>" & System.Net.WebUtility.HtmlEncode(scompnameprint) & "</center></h1>")
         sb.Append("<center><h3>Accounts Statement</center></h3>")
         ' The period is the range the grid's rows were queried for, even if the pickers have been
         ' changed or reset since.
         sb.Append("<center><h3>For the Period : " & Format(mshowndatefm, sDTDefaultFMT) & " - " & Format(mshowndateto, sDTDefaultFMT) & "</center></h3>")
         sb.Append("<br />")
         sb.Append("<center><h3>Account : " & System.Net.WebUtility.HtmlEncode(acctcdfm.Text) & " - " & System.Net.WebUtility.HtmlEncode(acctcdfm_desc.Text) & "</center></h3>")
-
-        Dim ColumnListVisible As String = ""
-        ColumnListVisible = "ROWID,ACCTCODE,ACCTDESC,VOCHDATE,SEQNO,BRANCODE,VOCHTYPE,VOCHNO,REFNO,REFDATE,REMARKS,QTY,RATE,GRSAMOUNT,DEBIT,CREDIT,CLOSAMNT"
-
-        Dim ColumnsNotRequired As String = ""
-        ColumnsNotRequired = "ROWID,SEQNO,QTY,RATE,GRSAMOUNT,DEBIT,CREDIT,CLOSAMNT"
 
         sb.Append("<p class='ex1'>")
         sb.Append("<table width='100%' align='center' border='1px' cellpadding='5' cellspacing='0' ")
@@ -750,8 +733,7 @@ Public Class GLAcctStat
         sb.Append("</p>")
         sb.Append("</body>")
         sb.Append("</html>")
-        strifexsist = sb.ToString()
-        Return strifexsist
+        Return sb.ToString()
     End Function
 
 
